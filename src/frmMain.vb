@@ -64,8 +64,7 @@ Public Class frmMain
         End Try
         If wbName.Contains(".xlsx") Then
             SaveFileDialog1.FileName = wbName.Replace(".xlsx", "")
-        End If
-        If wbName.Contains(".xls") Then
+        ElseIf wbName.Contains(".xls") Then
             SaveFileDialog1.FileName = wbName.Replace(".xls", "")
         End If
         If wbName.Contains(".csv") Then
