@@ -62,7 +62,6 @@ Namespace System.Windows.Forms
 
         Public Sub New()
             AutoSize = True
-            AutoSizeMode = AutoSizeMode.GrowAndShrink
             Controls.Add(row)
         End Sub
 
