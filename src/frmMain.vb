@@ -16,7 +16,6 @@ Public Class frmMain
     Public Sub WorkbookView1_RangeSelectionChanged(ByVal sender As Object, ByVal e As SpreadsheetGear.Windows.Forms.RangeSelectionChangedEventArgs) Handles WorkbookView1.RangeSelectionChanged
         ' This is cleared first so that a selection which fails to parse leaves it False.
         CanCreateBool = False
-        currRange = e.RangeSelection
         Try
             ' An address such as "$B$2:$D$5" becomes "$B$2$D$5", then "B$2$D$5", which splits into
             ' B, 2, D and 5.
@@ -31,9 +30,12 @@ Public Class frmMain
             ' so row "2" becomes 1.
             CurrRow = CInt(faddress(1) - 1)
             CurrCol = currCell.Column
+            ' The range is taken only with the row and column it starts at, so a whole row or
+            ' column, whose address does not parse, leaves the previous selection in force.
+            currRange = e.RangeSelection
 
             ' A single-cell address splits into only two parts, so this line throws and
-            ' CanCreateBool stays False, while CurrRow and CurrCol keep the values just set.
+            ' CanCreateBool stays False, while CurrRow, CurrCol and currRange keep the values just set.
             Me.Text = "ZALMETIX - Excel to DXF | " + faddress(0) + faddress(1) + ":" + faddress(2) + faddress(3)
             CanCreateBool = True
         Catch ex As Exception
@@ -51,7 +53,7 @@ Public Class frmMain
         ' The Finally block releases the lock even if GetWorkbook throws. The exception then
         ' propagates, and CanGo and visibility stay unchanged.
         WorkbookView.GetLock()
-        Dim success As Boolean
+        Dim success As Boolean = False
         Try
             Dim wb As SpreadsheetGear.IWorkbook = SpreadsheetGear.Factory.GetWorkbook(wbName, System.Globalization.CultureInfo.CurrentCulture)
             WorkbookView.ActiveWorkbook = wb
@@ -60,7 +62,6 @@ Public Class frmMain
             CanGo = True
         Finally
             WorkbookView.ReleaseLock()
-            success = False
         End Try
         If wbName.Contains(".xlsx") Then
             SaveFileDialog1.FileName = wbName.Replace(".xlsx", "")
@@ -103,10 +104,11 @@ Public Class frmMain
         Try
             Dim path As String = IO.Path.GetDirectoryName(SaveFileDialog1.FileName)
             Try
-                ' Write access is probed by creating and deleting a Test subfolder. An existing
-                ' Test folder there is deleted with its contents.
-                My.Computer.FileSystem.CreateDirectory(path & "\Test")
-                My.Computer.FileSystem.DeleteDirectory(path & "\Test", Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.DeleteAllContents)
+                ' Write access is probed by creating and deleting a new Test subfolder, named apart
+                ' from any folder already there.
+                Dim probe As String = path & "\Test" & Guid.NewGuid().ToString("N")
+                My.Computer.FileSystem.CreateDirectory(probe)
+                My.Computer.FileSystem.DeleteDirectory(probe, Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.DeleteAllContents)
             Catch ex As Exception
                 MsgBox("Cannot get write access to the model folder location. Please save the model to a different location first.", MsgBoxStyle.Information, "ZALMETIX")
                 Exit Sub
@@ -234,10 +236,11 @@ Public Class frmMain
             Dim savePath As String = SaveFileDialog1.FileName
             dxf.DrawingVariables.AcadVer = netDxf.Header.DxfVersion.AutoCad2000
             dxf.Save(savePath, False)
-            WorkbookView1.ReleaseLock()
 
         Catch ex As Exception
             MsgBox(ex.ToString)
+        Finally
+            WorkbookView1.ReleaseLock()
         End Try
 
         Return True

@@ -143,7 +143,9 @@ Public Class FrmMainTests
         form.SetActiveWorkbook(View, Book())
         SelectBlock(1, 1, 2, 2)
         form.SaveFileDialog1.FileName = Path.Combine(folder, "out.dxf")
+        File.WriteAllText(Directory.CreateDirectory(Path.Combine(folder, "Test")).FullName & "/keep.txt", "")
         form.PublishDXF()
+        Assert.True(File.Exists(Path.Combine(folder, "Test", "keep.txt")))
 
         Dim dxf = IO.File.ReadAllLines(form.SaveFileDialog1.FileName)
         Dim records As New List(Of Dictionary(Of String, String))
@@ -158,6 +160,11 @@ Public Class FrmMainTests
         Assert.Equal({-120.0, -60.0, 0.0}, lines.Select(Function(l) number(l, "20")).Distinct().OrderBy(Function(y) y))
         Dim texts = records.Where(Function(r) r("0") = "TEXT").Select(Function(t) String.Join(" ", t("1"), number(t, "11"), number(t, "21"), number(t, "40")))
         Assert.Equal({"12 265.545 -30 25", "Hello 459.06 -30 50"}, texts)
+
+        ' A save that fails is reported, and the view is unlocked for other threads again.
+        form.SaveFileDialog1.FileName = Directory.CreateDirectory(Path.Combine(folder, "taken.dxf")).FullName
+        Assert.Single(Answering(Sub() form.PublishDXF()))
+        Assert.True(Task.Run(Sub() View.GetLock()).Wait(2000))
     End Sub
 
     <Fact>
