@@ -43,7 +43,7 @@ Public Class frmMain
         End Try
     End Sub
 
-    Private Sub RibbonButton1_Click(sender As Object, e As EventArgs) Handles btnOpen.Click
+    Private Sub btnOpen_Click(sender As Object, e As EventArgs) Handles btnOpen.Click
         OpenFileDialog1.Filter = "SpreadSheet|*.xlsx*|Comma Delimited|*.csv|All Files|*.*"
         If OpenFileDialog1.ShowDialog() = DialogResult.Cancel Then Exit Sub
         SetActiveWorkbook(WorkbookView1, OpenFileDialog1.FileName)
@@ -73,7 +73,7 @@ Public Class frmMain
         End If
         Return success
     End Function
-    Private Sub RibbonButton2_Click(sender As Object, e As EventArgs) Handles btnSave.Click
+    Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
 
         ' This removes ".dxf" left by an earlier export, so the dialog suggests the base name.
         If SaveFileDialog1.FileName.Contains(".dxf") Then
@@ -266,7 +266,7 @@ Public Class frmMain
         Return selColWidth
     End Function
 
-    Private Sub RibbonButton5_Click(sender As Object, e As EventArgs) Handles btnDXF.Click
+    Private Sub btnDXF_Click(sender As Object, e As EventArgs) Handles btnDXF.Click
         If CanGo = False Then
             MsgBox("Open an existing Spreadhseet or save the current sheet first.", MsgBoxStyle.Information, "ZALMETIX")
             Exit Sub
@@ -298,7 +298,7 @@ Public Class frmMain
         PublishDXF()
     End Sub
 
-    Private Sub RibbonButton1_Click_1(sender As Object, e As EventArgs) Handles RibbonButton1.Click
+    Private Sub RibbonButton1_Click(sender As Object, e As EventArgs) Handles RibbonButton1.Click
         Dim frmAbout As New frmAbout
         frmAbout.ShowDialog()
     End Sub
