@@ -24,11 +24,10 @@ Public Class frmMain
             Dim faddress = newStr.Substring(1, newStr.Length - 1).Split("$"c)
 
             Dim wb As SpreadsheetGear.IWorkbook = WorkbookView1.ActiveWorkbook
-            Dim currCell As SpreadsheetGear.IRange
-            currCell = wb.ActiveWorksheet.Cells(faddress(0) + faddress(1))
+            Dim currCell As SpreadsheetGear.IRange = wb.ActiveWorksheet.Cells(faddress(0) + faddress(1))
             ' The text row number minus 1 gives the zero-based row that Cells(row, col) expects,
             ' so row "2" becomes 1.
-            CurrRow = CInt(faddress(1) - 1)
+            CurrRow = faddress(1) - 1
             CurrCol = currCell.Column
             ' The range is taken only with the row and column it starts at, so a whole row or
             ' column, whose address does not parse, leaves the previous selection in force.
@@ -155,21 +154,11 @@ Public Class frmMain
                 CellHeight = row1Height
                 rowsum += CellHeight
 
-                Dim tCol As Integer
-                tCol = CurrCol
+                Dim tCol As Integer = CurrCol
                 colsum = 0
                 Do Until tCol = selectedRange.ColumnCount + CurrCol
-                    Dim cell0width As Double
-                    If tCol = 0 Then
-                        cell0width = 0 ' is hidden width
-                    Else
-                        cell0width = (Cells(0, tCol).ColumnWidth * 21)
-                    End If
-                    Dim CellWidth As Double
                     ' A ColumnWidth of 8.43 gives 8.43 * 21 = 177.03 drawing units.
-                    CellWidth = Cells(0, tCol).ColumnWidth * 21
-                    Dim CellHeiht2 As Double
-                    CellHeiht2 = 60 ' Not required right now
+                    Dim CellWidth As Double = Cells(0, tCol).ColumnWidth * 21
                     If tCol > 0 Then
                         ' Each left edge adds the width of the column before it. A selection
                         ' starting at column index 0 begins at x = 0; otherwise it begins at that
@@ -199,18 +188,12 @@ Public Class frmMain
                     dxf.AddEntity(myLine4)
                     ' Empty cells still get a rectangle but no text.
                     If Not Cells(currRowVar, tCol).Value Is Nothing Then
-                        Dim midpointx1 As Double = tpointa.X
-                        Dim midpointy1 As Double = tpointa.Y
-                        Dim midpointx2 As Double = tpointc.X
-                        Dim midpointy2 As Double = tpointc.Y
                         ' The centre is the midpoint of opposite corners a and c, and with
                         ' BaselineCenter the text baseline sits on it.
-                        Dim centerX As Double = (midpointx1 + midpointx2) / 2
-                        Dim centerY As Double = (midpointy1 + midpointy2) / 2
+                        Dim centerX As Double = (tpointa.X + tpointc.X) / 2
+                        Dim centerY As Double = (tpointa.Y + tpointc.Y) / 2
 
-
-                        Dim v3 As netDxf.Vector3
-                        v3 = New netDxf.Vector3(centerX, centerY, 0.0F)
+                        Dim v3 As New netDxf.Vector3(centerX, centerY, 0)
 
                         Dim tTextStyle As New netDxf.Tables.TextStyle(Cells(currRowVar, tCol).Font.Name)
 
