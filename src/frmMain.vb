@@ -52,7 +52,7 @@ Public Class frmMain
         ' The Finally block releases the lock even if GetWorkbook throws. The exception then
         ' propagates, and CanGo and visibility stay unchanged.
         WorkbookView.GetLock()
-        Dim success As Boolean = False
+        Dim success As Boolean
         Try
             Dim wb As SpreadsheetGear.IWorkbook = SpreadsheetGear.Factory.GetWorkbook(wbName, System.Globalization.CultureInfo.CurrentCulture)
             WorkbookView.ActiveWorkbook = wb
